@@ -7,7 +7,7 @@ Module Program
         If String.IsNullOrEmpty(root) Then
             root = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Microsoft", "Microsoft SQL Server Local DB", "Instances")
         End If
-        Dim verb = If(args.Length > 0, args(0).ToLowerInvariant(), "")
+        Dim verb = If(args.Length > 0, args(0), "")
         If verb = "c" AndAlso args.Length > 1 Then
             Directory.CreateDirectory(Path.Combine(root, args(1)))
             Console.WriteLine("LocalDB instance ""{0}"" created.", args(1))

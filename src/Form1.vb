@@ -65,6 +65,7 @@ Public Class Form1
             Return
         End If
         Dim dbv As String = ""
+        Dim ver As String = ""
         Dim strconfig As String = Directory.GetParent(Application.StartupPath).FullName & "\Temp\config.json"
         If Not File.Exists(strconfig) Then
             MessageBox.Show("配置文件没找到。" & vbCrLf & strconfig, "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -75,17 +76,21 @@ Public Class Form1
             dbv = ""
         ElseIf R2016.Checked Then
             dbv = "KBDB2016"
+            ver = "13.0"
         ElseIf R2017.Checked Then
             dbv = "KBDB2017"
+            ver = "14.0"
         ElseIf R2019.Checked Then
             dbv = "KBDB2019"
+            ver = "15.0"
         ElseIf R2022.Checked Then
             dbv = "KBDB2022"
+            ver = "16.0"
         End If
         Try
             ' Process.Start does not wait for sqllocaldb to exit, so the config is written and
             ' success shown before creation ends.
-            Process.Start("sqllocaldb.exe", "c " & dbv)
+            Process.Start("sqllocaldb.exe", "c " & dbv & " " & ver)
             ' JSON that is not an object makes CType throw into the Catch. A literal null leaves
             ' obj Nothing, and "null" is written back.
             Dim obj As JObject = CType(JsonConvert.DeserializeObject(File.ReadAllText(strconfig)), JObject)

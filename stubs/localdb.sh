@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Stand-in install of SQL Server Express LocalDB 11.0 (2012) and 15.0 (2019), which can't be had here:
-# builds the sqllocaldb.exe stand-in once per version with that version's FileVersion, writes the
-# registry keys LocalDB's installer writes (into Mono's registry files), puts sqllocaldb.exe on PATH
+# builds the sqllocaldb.exe stand-in once per version with that version's number and FileVersion,
+# writes the registry keys LocalDB's installer writes (into Mono's registry files), puts sqllocaldb.exe on PATH
 # (a script that runs the 15.0 build with mono, as Mono hands a managed .exe found on PATH to mono
 # by its bare name), then runs the command it is given: bash stubs/localdb.sh COMMAND...
 set -e
@@ -10,7 +10,7 @@ out=$here/out
 keys="$out/registry/LocalMachine/software/microsoft/microsoft sql server local db/installed versions"
 for v in 11.0=2011.0110.2100.060 15.0=2019.0150.2000.05; do
   ver=${v%%=*}
-  [ -f "$out/$ver/sqllocaldb.exe" ] || dotnet build "$here/sqllocaldb" -nologo -v q -p:FileVersion=${v#*=} -o "$out/$ver" >&2
+  [ -f "$out/$ver/sqllocaldb.exe" ] || dotnet build "$here/sqllocaldb" -nologo -v q -p:FileVersion=${v#*=} -p:AssemblyVersion=$ver -o "$out/$ver" >&2
   mkdir -p "$keys/$ver"
   printf '<values>\n<value name="InstanceAPIPath" type="string">%s</value>\n</values>\n' "$out/$ver/sqllocaldb.exe" >"$keys/$ver/values.xml"
 done

@@ -94,6 +94,19 @@ Public Class Form1Tests
         End Using
         Assert.Equal("{""DBV"":""KBDB2019"",""Server"":""(localdb)""}", File.ReadAllText(Config))
         Assert.True(Wait(Function() Directory.Exists(instance)))
+        ' 2016 makes a 13.0 instance, not one of the newest version installed (15.0).
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey(VersionsKey & "\13.0").Close()
+        Dim version = Path.Combine(Instances, "KBDB2016", "version")
+        If File.Exists(version) Then File.Delete(version)
+        Try
+            Using form As New Form1()
+                form.Show()
+                Click(form, {"R2016", "Button1"}, DialogResult.Yes, DialogResult.OK)
+            End Using
+        Finally
+            Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(VersionsKey & "\13.0")
+        End Try
+        Assert.True(Wait(Function() File.Exists(version) AndAlso File.ReadAllText(version) = "13.0"))
     End Sub
 
     <Fact>

@@ -51,8 +51,10 @@ Public Class Form1
                                 R2022.Tag = strver
                         End Select
                     End If
+                    localMachine1.Close()
                 End If
             Next
+            localMachine.Close()
         End If
         ' R2012 is checked by default, so its build is shown at load.
         If R2012.Tag IsNot Nothing Then

@@ -6,9 +6,9 @@ Imports Newtonsoft.Json.Linq
 
 Public Class Form1
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim localMachine = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Microsoft SQL Server Local DB\Installed Versions")
-        If localMachine IsNot Nothing Then
-            For Each v In localMachine.GetSubKeyNames()
+        Dim installedVersions = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Microsoft SQL Server Local DB\Installed Versions")
+        If installedVersions IsNot Nothing Then
+            For Each v In installedVersions.GetSubKeyNames()
                 ' Unlisted key names enable nothing. All five buttons start disabled in the
                 ' designer.
                 Select Case v
@@ -23,13 +23,13 @@ Public Class Form1
                     Case "16.0"
                         R2022.Enabled = True
                 End Select
-                Dim localMachine1 = localMachine.OpenSubKey(v)
-                If localMachine1 IsNot Nothing Then
-                    Dim objpath As String = CStr(localMachine1.GetValue("InstanceAPIPath"))
+                Dim versionKey = installedVersions.OpenSubKey(v)
+                If versionKey IsNot Nothing Then
+                    Dim instanceApiPath As String = CStr(versionKey.GetValue("InstanceAPIPath"))
                     ' File.Exists is False when the value is missing, so that key is skipped.
-                    If File.Exists(objpath) Then
+                    If File.Exists(instanceApiPath) Then
                         Dim filever As String, strver As String
-                        filever = GetVersionInfo(New FileInfo(objpath).FullName).FileVersion
+                        filever = GetVersionInfo(New FileInfo(instanceApiPath).FullName).FileVersion
                         ' Takes the FileVersion characters at 1-based positions 7–8, 9, 11–14 and
                         ' 17, joined by dots. Mid returns an empty piece past the end, so a
                         ' shorter string gives dots with parts missing.
@@ -51,10 +51,10 @@ Public Class Form1
                                 R2022.Tag = strver
                         End Select
                     End If
-                    localMachine1.Close()
+                    versionKey.Close()
                 End If
             Next
-            localMachine.Close()
+            installedVersions.Close()
         End If
         ' R2012 is checked by default, so its build is shown at load.
         If R2012.Tag IsNot Nothing Then

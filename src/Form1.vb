@@ -29,13 +29,12 @@ Public Class Form1
                     ' File.Exists is False when the value is missing, so that key is skipped.
                     If File.Exists(instanceApiPath) Then
                         Dim filever As String, strver As String
-                        filever = GetVersionInfo(New FileInfo(instanceApiPath).FullName).FileVersion
+                        filever = GetVersionInfo(instanceApiPath).FileVersion
                         ' Takes the FileVersion characters at 1-based positions 7–8, 9, 11–14 and
                         ' 17, joined by dots. Mid returns an empty piece past the end, so a
                         ' shorter string gives dots with parts missing.
                         strver = Mid(filever, 7, 2) & "." & Mid(filever, 9, 1) & "." & Mid(filever, 11, 4) & "." & Mid(filever, 17, 1)
-                        Dim s = If(Mid(filever, 18, 1) <> " ", Mid(filever, 18, 1), "")
-                        strver = strver & s
+                        strver = strver & If(Mid(filever, 18, 1) <> " ", Mid(filever, 18, 1), "")
                         ' The Tag is chosen by the version's first four characters, not the
                         ' registry key, so "2011" fills R2012 and any other prefix sets no Tag.
                         Select Case Mid(filever, 1, 4)
